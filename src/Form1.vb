@@ -151,13 +151,13 @@ Public Class Form1
             Width2 = 0
             Height2 = 0
 
-            ' The preview is optional. If Image cannot load the file, PictureBox1 stays empty and
-            ' parsing still runs.
+            ' The preview is optional. If Image cannot load the file, PictureBox1 stays empty, the
+            ' file is closed all the same and parsing still runs.
             Try
-                Dim fs As IO.FileStream = New IO.FileStream(filePath2, IO.FileMode.Open)
-                Dim im As Image = System.Drawing.Image.FromStream(fs)
-                PictureBox1.Image = im
-                fs.Close()
+                Using fs As IO.FileStream = New IO.FileStream(filePath2, IO.FileMode.Open)
+                    Dim im As Image = System.Drawing.Image.FromStream(fs)
+                    PictureBox1.Image = im
+                End Using
                 PictureBox1.BorderStyle = BorderStyle.None
             Catch
             End Try
@@ -515,6 +515,33 @@ Err_Icon:
         filestream.Close()
         Button3.Enabled = False
         isChanged = False
+    End Sub
+
+    ''' <summary>
+    ''' Called after viewICO has read an icon. Points takes the pixels from _colourIndicies, which
+    ''' is 0-based (x, y), and each grid button shows its pixel the way Button_Click does.
+    ''' </summary>
+    Private Sub drawButtons()
+
+        Dim row As Integer
+        Dim col As Integer
+        Dim objButton As System.Windows.Forms.Button
+
+        For row = 1 To 32
+            For col = 1 To 32
+                objButton = Buttons(row, col)
+                Points(row, col) = _colourIndicies(col - 1, row - 1)
+                If Points(row, col) = -1 Then
+                    objButton.Text = "T"
+                    objButton.BackColor = System.Drawing.Color.White
+                Else
+                    objButton.Text = ""
+                    objButton.BackColor = System.Drawing.Color.FromArgb(rgb(2, Points(row, col)), rgb(1, Points(row, col)), rgb(0, Points(row, col)))
+                End If
+                objButton.Enabled = True
+            Next col
+        Next row
+
     End Sub
 
     ''' <summary>
