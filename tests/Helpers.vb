@@ -57,9 +57,9 @@ Module Helpers
         Return p
     End Function
 
-    Function WriteIcon(Optional pixels As Integer(,) = Nothing) As String
+    Function WriteIcon() As String
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ico")
-        File.WriteAllBytes(path, MakeIcon(If(pixels, TestPixels())))
+        File.WriteAllBytes(path, MakeIcon(TestPixels()))
         Return path
     End Function
 
