@@ -88,6 +88,7 @@ Public Class Form1
         g = Me.CreateGraphics()
         DpiX1 = g.DpiX
         DpiY1 = g.DpiY
+        g.Dispose()
         ChangeScreen()
         drawButtons2()
         Me.ActiveControl = StatusStrip1
@@ -197,6 +198,8 @@ Public Class Form1
         ' This holds the file as opened; saveFile writes it out as the backup.
         FileContents = My.Computer.FileSystem.ReadAllBytes(filePath2)
 
+        ' A file that ends before all the fields below are read is not an icon either.
+        On Error GoTo Err_Read
 
         '''----------------------------------------------------------------------
         ' ICON HEADER
@@ -413,6 +416,8 @@ Public Class Form1
 
 ' On failure the grid and palette go back to their idle state, and isError tells the caller to
 ' skip drawing.
+Err_Read:
+        ICOInfo = "no Icon"
 Err_Icon:
 
         viewICO = ICOInfo
@@ -428,15 +433,15 @@ Err_Icon:
         Dim icoY As Integer
         Dim newPoints(40, 40) As Integer
 
-        ' FileMode.Open does not truncate. Only the pixel and mask bytes are overwritten in place;
-        ' the header, palette and file length stay as they were.
-        Dim filestream As IO.BinaryWriter = New IO.BinaryWriter(System.IO.File.Open(filePath2, IO.FileMode.Open))
-
         ' The backup is written only when no .bak exists, so it keeps the earliest contents and
         ' later saves never replace it.
         If My.Computer.FileSystem.FileExists(filePath2 & ".bak") = False Then
             My.Computer.FileSystem.WriteAllBytes(filePath2 & ".bak", FileContents, False)
         End If
+
+        ' FileMode.Open does not truncate. Only the pixel and mask bytes are overwritten in place;
+        ' the header, palette and file length stay as they were.
+        Dim filestream As IO.BinaryWriter = New IO.BinaryWriter(System.IO.File.Open(filePath2, IO.FileMode.Open))
 
         filestream.BaseStream.Position = dataLocation
 
