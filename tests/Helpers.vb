@@ -117,7 +117,7 @@ Module Helpers
         Return form.GroupBox2.Controls.OfType(Of Button).Single(Function(b) CInt(b.Tag) = tag)
     End Function
 
-    Sub Open(form As Form1, path As String, ParamArray before() As String)
-        Answer(Sub() form.ToolStripMenuItem4.PerformClick(), before.Concat({path}).ToArray())
-    End Sub
+    Function Open(form As Form1, path As String, ParamArray before() As String) As List(Of String)
+        Return Answer(Sub() form.ToolStripMenuItem4.PerformClick(), before.Concat({path}).ToArray())
+    End Function
 End Module

@@ -61,7 +61,7 @@ Public Class JobTests
         Dim notIcon = IO.Path.GetTempFileName()
         File.WriteAllText(notIcon, "This is a text file, not an icon.")
 
-        Dim seen = Answer(Sub() form.ToolStripMenuItem4.PerformClick(), "No", notIcon)
+        Dim seen = Open(form, notIcon, "No")
 
         Assert.Equal("Confirmation: Do you want to save the changes?", seen(0))
         Assert.Equal("no Icon", form.TextBox1.Text)
