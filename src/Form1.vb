@@ -48,7 +48,7 @@ Public Class Form1
     Dim Character As Integer
     Dim Width2 As Integer
     Dim Height2 As Integer
-    Dim isClicked As Integer
+    Dim clickedTag As Integer
     ''' <summary>
     ''' -1 means no colour is selected yet, so grid clicks do nothing until a palette button is
     ''' chosen.
@@ -193,7 +193,7 @@ Public Class Form1
 
 
         ' FileShare.Read lets ReadAllBytes open the same file while this reader is still open.
-        Dim filestream As IO.BinaryReader = New IO.BinaryReader(System.IO.File.Open(filePath2, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read))
+        Dim reader As IO.BinaryReader = New IO.BinaryReader(System.IO.File.Open(filePath2, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read))
 
         ' This holds the file as opened; saveFile writes it out as the backup.
         FileContents = My.Computer.FileSystem.ReadAllBytes(filePath2)
@@ -204,9 +204,9 @@ Public Class Form1
         '''----------------------------------------------------------------------
         ' ICON HEADER
         '''----------------------------------------------------------------------
-        getIcondir.idReserved = filestream.ReadUInt16
+        getIcondir.idReserved = reader.ReadUInt16
 
-        getIcondir.idType = filestream.ReadUInt16
+        getIcondir.idType = reader.ReadUInt16
 
         ' In the ICO format the reserved word is 0 and type 1 marks an icon.
         If getIcondir.idReserved <> 0 Or getIcondir.idType <> 1 Then
@@ -214,63 +214,63 @@ Public Class Form1
             GoTo Err_Icon
         End If
 
-        getIcondir.idCount = filestream.ReadUInt16
+        getIcondir.idCount = reader.ReadUInt16
 
         '''----------------------------------------------------------------------
         For currentIcon = 1 To 1
             '''----------------------------------------------------------------------
             ' ICONDIRENTRY Structure
             '''----------------------------------------------------------------------
-            ' Puts Filestream Back At Start Of Next Icon
-            filestream.BaseStream.Position = 6 + (16 * (currentIcon - 1))
+            ' Puts Reader Back At Start Of Next Icon
+            reader.BaseStream.Position = 6 + (16 * (currentIcon - 1))
 
             ' Entry fields are read at fixed offsets from 6, 16 bytes per entry; only the first
             ' entry is read.
-            getIcondirentry.bWidth = filestream.ReadByte
-            filestream.BaseStream.Position = 7 + (16 * (currentIcon - 1))
-            getIcondirentry.bHeight = filestream.ReadByte
-            filestream.BaseStream.Position = 8 + (16 * (currentIcon - 1))
-            getIcondirentry.bColorCount = filestream.ReadByte
-            filestream.BaseStream.Position = 9 + (16 * (currentIcon - 1))
-            getIcondirentry.bReserved = filestream.ReadByte
-            filestream.BaseStream.Position = 10 + (16 * (currentIcon - 1))
-            getIcondirentry.wPlanes = filestream.ReadUInt16
-            filestream.BaseStream.Position = 12 + (16 * (currentIcon - 1))
-            getIcondirentry.wBitCount = filestream.ReadUInt16
-            filestream.BaseStream.Position = 14 + (16 * (currentIcon - 1))
-            getIcondirentry.dwBytesInRes = filestream.ReadUInt32
-            filestream.BaseStream.Position = 18 + (16 * (currentIcon - 1))
-            getIcondirentry.dwImageOffset = filestream.ReadUInt32
+            getIcondirentry.bWidth = reader.ReadByte
+            reader.BaseStream.Position = 7 + (16 * (currentIcon - 1))
+            getIcondirentry.bHeight = reader.ReadByte
+            reader.BaseStream.Position = 8 + (16 * (currentIcon - 1))
+            getIcondirentry.bColorCount = reader.ReadByte
+            reader.BaseStream.Position = 9 + (16 * (currentIcon - 1))
+            getIcondirentry.bReserved = reader.ReadByte
+            reader.BaseStream.Position = 10 + (16 * (currentIcon - 1))
+            getIcondirentry.wPlanes = reader.ReadUInt16
+            reader.BaseStream.Position = 12 + (16 * (currentIcon - 1))
+            getIcondirentry.wBitCount = reader.ReadUInt16
+            reader.BaseStream.Position = 14 + (16 * (currentIcon - 1))
+            getIcondirentry.dwBytesInRes = reader.ReadUInt32
+            reader.BaseStream.Position = 18 + (16 * (currentIcon - 1))
+            getIcondirentry.dwImageOffset = reader.ReadUInt32
             '''----------------------------------------------------------------------
 
 
             '''----------------------------------------------------------------------
             ' BITMAPINFOHEADER 
-            filestream.BaseStream.Position = 22 + (16 * (getIcondir.idCount - 1))
+            reader.BaseStream.Position = 22 + (16 * (getIcondir.idCount - 1))
             ' With one image the header is read at offset 22, right after the 6-byte directory and
             ' one 16-byte entry. dwImageOffset is not used for seeking, so the image data must
             ' start there.
-            getBitmapinfoheader.biSize = filestream.ReadUInt32
-            filestream.BaseStream.Position = 26 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biWidth = filestream.ReadUInt32
-            filestream.BaseStream.Position = 30 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biHeight = filestream.ReadUInt32
-            filestream.BaseStream.Position = 34 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biPlanes = filestream.ReadUInt16
-            filestream.BaseStream.Position = 36 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biBitCount = filestream.ReadUInt16
-            filestream.BaseStream.Position = 38 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biCompression = filestream.ReadUInt32
-            filestream.BaseStream.Position = 42 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biSizeImage = filestream.ReadUInt32
-            filestream.BaseStream.Position = 46 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biXPelsPerMeter = filestream.ReadInt32
-            filestream.BaseStream.Position = 50 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biYPelsPerMeter = filestream.ReadInt32
-            filestream.BaseStream.Position = 54 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biClrUsed = filestream.ReadInt32
-            filestream.BaseStream.Position = 58 + (16 * (getIcondir.idCount - 1))
-            getBitmapinfoheader.biClrImportant = filestream.ReadInt32
+            getBitmapinfoheader.biSize = reader.ReadUInt32
+            reader.BaseStream.Position = 26 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biWidth = reader.ReadUInt32
+            reader.BaseStream.Position = 30 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biHeight = reader.ReadUInt32
+            reader.BaseStream.Position = 34 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biPlanes = reader.ReadUInt16
+            reader.BaseStream.Position = 36 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biBitCount = reader.ReadUInt16
+            reader.BaseStream.Position = 38 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biCompression = reader.ReadUInt32
+            reader.BaseStream.Position = 42 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biSizeImage = reader.ReadUInt32
+            reader.BaseStream.Position = 46 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biXPelsPerMeter = reader.ReadInt32
+            reader.BaseStream.Position = 50 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biYPelsPerMeter = reader.ReadInt32
+            reader.BaseStream.Position = 54 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biClrUsed = reader.ReadInt32
+            reader.BaseStream.Position = 58 + (16 * (getIcondir.idCount - 1))
+            getBitmapinfoheader.biClrImportant = reader.ReadInt32
             '''----------------------------------------------------------------------
 
 
@@ -298,10 +298,10 @@ Public Class Form1
                 numColors = bits
                 For color = 1 To numColors
                     ' Palette entries are stored blue, green, red, reserved.
-                    RGBColor.rgbBlue = filestream.ReadByte
-                    RGBColor.rgbGreen = filestream.ReadByte
-                    RGBColor.rgbRed = filestream.ReadByte
-                    RGBColor.rgbReserved = filestream.ReadByte
+                    RGBColor.rgbBlue = reader.ReadByte
+                    RGBColor.rgbGreen = reader.ReadByte
+                    RGBColor.rgbRed = reader.ReadByte
+                    RGBColor.rgbReserved = reader.ReadByte
 
                     ' Each value is padded to three characters so the columns line up. Example: 7
                     ' becomes "  7".
@@ -324,7 +324,7 @@ Public Class Form1
             ReDim _colourIndicies(Width2 - 1, Height2 - 1)
             ' After the 40-byte header and 16 four-byte palette entries, the stream stands at 126
             ' (22 + 40 + 64). This is where pixel data starts, and saveFile writes back from here.
-            dataLocation = filestream.BaseStream.Position
+            dataLocation = reader.BaseStream.Position
 
             ' Bitmap rows are stored bottom-up, so the first row read fills the last row of the
             ' array.
@@ -333,7 +333,7 @@ Public Class Form1
                 While (col < Width2 - 1)
                     ' A row of 32 four-bit pixels is 16 bytes, read four at a time; each byte
                     ' holds two pixels.
-                    lowhigh = New Byte() {filestream.ReadByte(), filestream.ReadByte(), filestream.ReadByte(), filestream.ReadByte()}
+                    lowhigh = New Byte() {reader.ReadByte(), reader.ReadByte(), reader.ReadByte(), reader.ReadByte()}
                     index = 0
                     While (index <= 3) And (col <= (Width2 - 1))
                         ' The high nibble is the left pixel and the low nibble the right one.
@@ -360,7 +360,7 @@ Public Class Form1
                 While (col < Width2 - 1)
                     ' A mask row of a 32-pixel icon is 32 bits, which is exactly these four bytes,
                     ' so one read covers one row.
-                    bitArray = New System.Collections.BitArray(New Byte() {filestream.ReadByte(), filestream.ReadByte(), filestream.ReadByte(), filestream.ReadByte()})
+                    bitArray = New System.Collections.BitArray(New Byte() {reader.ReadByte(), reader.ReadByte(), reader.ReadByte(), reader.ReadByte()})
                     Dim byteIndex As Integer = 0
                     While (byteIndex < bitArray.Length - 1) And (col < Width2 - 1)
                         For bitCounter As Integer = 0 To 7
@@ -411,7 +411,7 @@ Public Class Form1
         '''----------------------------------------------------------------------
 
         viewICO = ICOInfo
-        filestream.Close()
+        reader.Close()
         Exit Function
 
 ' On failure the grid and palette go back to their idle state, and isError tells the caller to
@@ -421,7 +421,7 @@ Err_Read:
 Err_Icon:
 
         viewICO = ICOInfo
-        filestream.Close()
+        reader.Close()
         drawButtons2c()
         isError = True
     End Function
@@ -441,9 +441,9 @@ Err_Icon:
 
         ' FileMode.Open does not truncate. Only the pixel and mask bytes are overwritten in place;
         ' the header, palette and file length stay as they were.
-        Dim filestream As IO.BinaryWriter = New IO.BinaryWriter(System.IO.File.Open(filePath2, IO.FileMode.Open))
+        Dim writer As IO.BinaryWriter = New IO.BinaryWriter(System.IO.File.Open(filePath2, IO.FileMode.Open))
 
-        filestream.BaseStream.Position = dataLocation
+        writer.BaseStream.Position = dataLocation
 
         ' Points is indexed (row, col), and newPoints swaps this to (col, row). Both are 1-based
         ' and index 0 is unused.
@@ -474,7 +474,7 @@ Err_Icon:
                 ' Two pixels go into one byte, the left one in the high nibble. Example: 10 and 3
                 ' give 163.
                 iCol0 = 16 * iCol0 + iCol1
-                filestream.BaseStream.WriteByte(CByte(iCol0))
+                writer.BaseStream.WriteByte(CByte(iCol0))
             Next
         Next
 
@@ -511,13 +511,13 @@ Err_Icon:
             ' newbyte was filled from index 4 down to 1 while walking columns right to left, so
             ' writing 1 to 4 puts columns 1-8 first and 25-32 last. Index 0 is never written out.
             For bytes = 1 To 4
-                filestream.BaseStream.WriteByte(newbyte(bytes))
+                writer.BaseStream.WriteByte(newbyte(bytes))
             Next
 
         Next icoY
 
 
-        filestream.Close()
+        writer.Close()
         Button3.Enabled = False
         isChanged = False
     End Sub
@@ -719,7 +719,6 @@ Err_Icon:
         Dim row As Integer
         Dim col As Integer
         Dim objButton As System.Windows.Forms.Button
-        Dim color As Integer
         Dim r As Integer
         Dim c As Integer
         If selColor = -1 Then
@@ -729,21 +728,21 @@ Err_Icon:
 
 
         objButton = DirectCast(sender, Button)
-        isClicked = objButton.Tag
+        clickedTag = objButton.Tag
         ' Tags hold 100 * row + col. Example: tag 1207 gives row 12, column 7.
-        r = Int(isClicked / 100)
-        c = isClicked - (100 * r)
+        r = Int(clickedTag / 100)
+        c = clickedTag - (100 * r)
 
         ' selColor is -1 when no colour has been chosen (such clicks return above), -2 for
         ' transparent, and otherwise the tag of the palette button.
         If selColor > -2 Then
-            color = Int(selColor / 100)
-            row = selColor - (100 * color)
+            row = Int(selColor / 100)
+            col = selColor - (100 * row)
             ' The palette index is 8 * (row - 1) + col - 1, from 0 to 15. Example: tag 203 gives
             ' index 10. rgb holds blue, green and red in rows 0 to 2, so FromArgb takes them in
             ' reverse.
-            objButton.BackColor = System.Drawing.Color.FromArgb(rgb(2, 8 * (color - 1) + row - 1), rgb(1, 8 * (color - 1) + row - 1), rgb(0, 8 * (color - 1) + row - 1))
-            Points(r, c) = (8 * (color - 1) + row - 1)
+            objButton.BackColor = System.Drawing.Color.FromArgb(rgb(2, 8 * (row - 1) + col - 1), rgb(1, 8 * (row - 1) + col - 1), rgb(0, 8 * (row - 1) + col - 1))
+            Points(r, c) = (8 * (row - 1) + col - 1)
             objButton.Text = ""
         Else
             Points(r, c) = -1
@@ -762,7 +761,7 @@ Err_Icon:
         Dim col As Integer
         Dim objButton2 As System.Windows.Forms.Button
         objButton2 = DirectCast(sender, Button)
-        isClicked = objButton2.Tag
+        clickedTag = objButton2.Tag
 
         ' This resets the border of the previously selected palette button. It is skipped when
         ' nothing or transparent was selected.
@@ -772,14 +771,14 @@ Err_Icon:
             Buttons2(row, col).FlatAppearance.BorderSize = 1
         End If
 
-        If isClicked > -1 Then
-            row = Int(isClicked / 100)
-            col = isClicked - (100 * row)
+        If clickedTag > -1 Then
+            row = Int(clickedTag / 100)
+            col = clickedTag - (100 * row)
             Buttons2(row, col).FlatAppearance.BorderSize = 2
             ' The label counts from 1, one more than the index used in rgb.
             Label1.Text = 8 * (row - 1) + col
             PictureBox2.BackColor = Color.FromArgb(rgb(2, 8 * (row - 1) + col - 1), rgb(1, 8 * (row - 1) + col - 1), rgb(0, 8 * (row - 1) + col - 1))
-            selColor = isClicked
+            selColor = clickedTag
         Else
             Label1.Text = "T"
             PictureBox2.BackColor = Color.White
