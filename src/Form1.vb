@@ -114,10 +114,7 @@ Public Class Form1
         End If
     End Sub
     Private Sub ToolStripMenuItem5_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem5.Click
-        Dim Url As String
-
-        Url = "https://author.example/iconedit.html"
-        callWebsite(Url)
+        callWebsite("https://author.example/iconedit.html")
     End Sub
 
     Private Sub ToolStripMenuItem6_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem6.Click
@@ -156,8 +153,7 @@ Public Class Form1
             ' file is closed all the same and parsing still runs.
             Try
                 Using fs As IO.FileStream = New IO.FileStream(filePath2, IO.FileMode.Open)
-                    Dim im As Image = System.Drawing.Image.FromStream(fs)
-                    PictureBox1.Image = im
+                    PictureBox1.Image = System.Drawing.Image.FromStream(fs)
                 End Using
                 PictureBox1.BorderStyle = BorderStyle.None
             Catch
@@ -673,7 +669,6 @@ Err_Icon:
             For col = 1 To 32
                 ' add button to the image
 
-                objButton = New System.Windows.Forms.Button
                 objButton = Buttons(row, col)
                 ' set button properties
 
@@ -693,7 +688,6 @@ Err_Icon:
 
                 ' add button to the image
 
-                objButton2 = New System.Windows.Forms.Button
                 objButton2 = Buttons2(row, col)
                 ' set button properties
 
@@ -704,7 +698,6 @@ Err_Icon:
             Next col
         Next row
 
-        objButton = New System.Windows.Forms.Button
         objButton = transButton
         objButton.BackgroundImage = Nothing
         objButton.BackColor = Color.White
@@ -804,7 +797,6 @@ Err_Icon:
 
                 ' add button to the image
 
-                objButton = New System.Windows.Forms.Button
                 objButton = Buttons2(row, col)
 
                 ' set button properties
