@@ -90,7 +90,7 @@ Public Class Form1
         DpiY1 = g.DpiY
         g.Dispose()
         ChangeScreen()
-        drawButtons2()
+        createButtons()
         Me.ActiveControl = StatusStrip1
     End Sub
     Private Sub ChangeScreen()
@@ -162,7 +162,7 @@ Public Class Form1
             TextBox1.Text = viewICO()
             If isError = False Then
                 drawButtons()
-                drawButtons3()
+                drawPalette()
 
             End If
         End If
@@ -418,7 +418,7 @@ Err_Icon:
 
         viewICO = ICOInfo
         reader.Close()
-        drawButtons2c()
+        resetButtons()
         isError = True
     End Function
 
@@ -549,7 +549,7 @@ Err_Icon:
     ''' Called once from Form1_Load. It creates the 32 by 32 pixel grid, the 2 by 8 palette and the
     ''' transparent button, all disabled until a file loads.
     ''' </summary>
-    Private Sub drawButtons2()
+    Private Sub createButtons()
 
         Dim row As Integer
         Dim col As Integer
@@ -655,10 +655,10 @@ Err_Icon:
 
     ''' <summary>
     ''' All existing buttons go back to their disabled starting colours and the selection display is
-    ''' cleared. This relies on drawButtons2 having already filled Buttons, Buttons2 and
+    ''' cleared. This relies on createButtons having already filled Buttons, Buttons2 and
     ''' transButton.
     ''' </summary>
-    Private Sub drawButtons2c()
+    Private Sub resetButtons()
 
         Dim row As Integer
         Dim col As Integer
@@ -784,7 +784,7 @@ Err_Icon:
     ''' <summary>
     ''' The palette buttons are coloured from rgb and enabled together with the transparent button.
     ''' </summary>
-    Private Sub drawButtons3()
+    Private Sub drawPalette()
 
         Dim row As Integer
         Dim col As Integer

@@ -106,7 +106,7 @@ Module Helpers
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Controls(c)))
     End Function
 
-    ''' <summary>The grid button of a pixel, by the tag that drawButtons2 gives it.</summary>
+    ''' <summary>The grid button of a pixel, by the tag that createButtons gives it.</summary>
     Function GridButton(form As Form1, row As Integer, col As Integer) As Button
         Return form.GroupBox1.Controls.OfType(Of Button).Single(Function(b) CInt(b.Tag) = 100 * row + col)
     End Function
