@@ -176,7 +176,7 @@ Public Class Form1
         Dim bits As Integer
 
         Dim color As Integer
-        Dim s As String
+        Dim paletteText As String
         Dim RGBColor As TagRGBQUAD 'RGBQUAD //aka color map
         Dim RGBstring As String
         Dim numColors As Integer
@@ -304,7 +304,7 @@ Public Class Form1
                     RGBstring = Space(3 - Len(RGBColor.rgbBlue.ToString)) & RGBColor.rgbBlue.ToString
                     RGBstring &= "  " & Space(3 - Len(RGBColor.rgbGreen.ToString)) & RGBColor.rgbGreen.ToString
                     RGBstring &= "  " & Space(3 - Len(RGBColor.rgbRed.ToString)) & RGBColor.rgbRed.ToString
-                    s &= RGBstring & vbCrLf
+                    paletteText &= RGBstring & vbCrLf
                     rgb(0, color - 1) = RGBColor.rgbBlue
                     rgb(1, color - 1) = RGBColor.rgbGreen
                     rgb(2, color - 1) = RGBColor.rgbRed
@@ -401,7 +401,7 @@ Public Class Form1
             ICOInfo &= vbCrLf & "Y Pels Per Meter : " & getBitmapinfoheader.biYPelsPerMeter.ToString
             ICOInfo &= vbCrLf & "Colors Used      : " & getBitmapinfoheader.biClrUsed.ToString
             ICOInfo &= vbCrLf & "Colors Important : " & getBitmapinfoheader.biClrImportant.ToString & vbCrLf
-            ICOInfo &= vbCrLf & "Colors : " & vbCrLf & s
+            ICOInfo &= vbCrLf & "Colors : " & vbCrLf & paletteText
             '''----------------------------------------------------------------------
         Next currentIcon
         '''----------------------------------------------------------------------
