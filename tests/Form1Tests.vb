@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-Public Class JobTests
+Public Class Form1Tests
     <Fact>
     Sub StartShowsTheIdleGridAndPalette()
         Dim width As Integer
